@@ -144,7 +144,7 @@ Public Class BackGroundSearch
             dSearch.PageSize = PageSize
             dSearch.ServerTimeLimit = New TimeSpan(0, 10, 0)
             ' Matches every group under RootPath; FilterString is not used by this query.
-            dSearch.Filter = "((objectClass=group))"
+            dSearch.Filter = "(objectClass=group)"
             Dim results As SearchResultCollection
             Try
                 results = dSearch.FindAll()

@@ -35,7 +35,7 @@ Public Class errorHandler
             End If
 
             Try
-                IO.File.Create(m_applicFolder & "\error_log.txt")
+                IO.File.Create(m_applicFolder & "\error_log.txt").Close()
             Catch ex As Exception
                 'nothing need to be done
             End Try

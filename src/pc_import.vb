@@ -472,7 +472,7 @@ Public Class pc_import
             ' Searches the whole subtree under LDAPPath and takes the first match. If nothing
             ' matches, FindOne returns Nothing and reading Path throws inside the Try, so no match
             ' and a failed connection both return "".
-            ouSearch.Filter = String.Format("((ou={0}))", EscapeLdapFilterValue(ObjectName))
+            ouSearch.Filter = String.Format("(ou={0})", EscapeLdapFilterValue(ObjectName))
 
             ouSearch.SearchScope = SearchScope.Subtree
 
@@ -511,7 +511,7 @@ Public Class pc_import
             Dim ouSearch As DirectorySearcher = New DirectorySearcher(ouEntry)
 
 
-            ouSearch.Filter = String.Format("((ou={0}))", EscapeLdapFilterValue(ObjectName))
+            ouSearch.Filter = String.Format("(ou={0})", EscapeLdapFilterValue(ObjectName))
 
             ouSearch.SearchScope = SearchScope.Subtree
 
@@ -562,7 +562,7 @@ Public Class pc_import
             Dim ouEntry As DirectoryEntry = New DirectoryEntry(configPath)
             Dim ouSearch As DirectorySearcher = New DirectorySearcher(ouEntry)
 
-            ouSearch.Filter = "((objectCategory=msExchPrivateMDB))"
+            ouSearch.Filter = "(objectCategory=msExchPrivateMDB)"
             ouSearch.SearchScope = SearchScope.Subtree
 
             Dim ouResult As SearchResult = ouSearch.FindOne

@@ -419,7 +419,7 @@ Public Class pc_importgroups
                 sGroupPath = row.Cells("samaccountname").Value.ToString()
 
                 RaiseEvent StatusStringChanged("Importing group members from " & sGroupPath & " ( " & currentimport & " of " & ImportCounter & " )")
-                Dim objRootDSE = New DirectorySearcher(ouString)
+                Dim objRootDSE = New DirectorySearcher(New DirectoryEntry(ouString))
                 objRootDSE.PageSize = 5
                 objRootDSE.ServerTimeLimit = New TimeSpan(0, 10, 0)
                 ' Groups are created with CN equal to their sAMAccountName, so the second pass
@@ -534,7 +534,7 @@ Public Class pc_importgroups
 
             'Creates a Directory Searcher Object     
             Dim searcher As DirectorySearcher = New DirectorySearcher(dir)
-            searcher.Filter = String.Format("((ou={0}))", EscapeLdapFilterValue(ObjectName))
+            searcher.Filter = String.Format("(ou={0})", EscapeLdapFilterValue(ObjectName))
             searcher.SearchScope = SearchScope.Subtree
 
             'Creates a result set using FindOne..standard search only returns first successful match...
@@ -559,7 +559,7 @@ Public Class pc_importgroups
 
             'Creates a Directory Searcher Object     
             Dim searcher As DirectorySearcher = New DirectorySearcher(dir)
-            searcher.Filter = String.Format("((ou={0}))", EscapeLdapFilterValue(ObjectName))
+            searcher.Filter = String.Format("(ou={0})", EscapeLdapFilterValue(ObjectName))
             searcher.SearchScope = SearchScope.Subtree
 
             'Creates a result set using FindOne..standard search only returns first successful match...
@@ -620,7 +620,7 @@ Public Class pc_importgroups
         Try
             Dim parentOU As New DirectoryEntry(LDAPPath)
             Dim search As New DirectorySearcher(parentOU)
-            search.Filter = String.Format("((cn={0}))", EscapeLdapFilterValue(userCN))
+            search.Filter = String.Format("(cn={0})", EscapeLdapFilterValue(userCN))
             search.SearchScope = DirectoryServices.SearchScope.Subtree
             search.PropertiesToLoad.Add("path")
             Dim userPath As DirectoryServices.SearchResult = search.FindOne
@@ -638,7 +638,7 @@ Public Class pc_importgroups
         Try
             Dim parentOU As New DirectoryEntry(LDAPPath)
             Dim search As New DirectorySearcher(parentOU)
-            search.Filter = String.Format("((cn={0}))", EscapeLdapFilterValue(userCN))
+            search.Filter = String.Format("(cn={0})", EscapeLdapFilterValue(userCN))
             search.SearchScope = DirectoryServices.SearchScope.Subtree
             Dim userName As DirectoryServices.DirectoryEntry = search.FindOne.GetDirectoryEntry
             parentOU.Close()

@@ -286,7 +286,7 @@ Public Class pswClass
             End If
 
             Try
-                IO.File.Create(m_saveFolder & "\userpasswords.txt")
+                IO.File.Create(m_saveFolder & "\userpasswords.txt").Close()
             Catch ex As Exception
                 'nothing need to be done
             End Try

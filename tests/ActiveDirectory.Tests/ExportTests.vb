@@ -1,0 +1,71 @@
+Public Class ExportTests
+    Private Shared Function Names(ByVal list As ListBox) As String()
+        Return list.Items.Cast(Of String).ToArray()
+    End Function
+
+    ''' <summary>Runs GO and waits for both searches to end.</summary>
+    Private Shared Function SearchDomain(ByVal main As MyAdPort, ByVal root As String) As pc_export
+        Dim panel As pc_export = OpenPanel(Of pc_export)(main, main.btn_Export)
+        panel.rootPath.Text = root
+        panel.btn_go.PerformClick()
+        Assert.True(Ui.Pump(Function() panel.ToolStripStatusLabel1.Text.EndsWith("users added") AndAlso panel.grouplist_nonsecurity.Items.Count > 0))
+        Return panel
+    End Function
+
+    Private Shared Function Export(ByVal panel As pc_export) As String
+        Dim file As String = Path.Combine(Path.GetTempPath(), "export_" & Guid.NewGuid().ToString("N") & ".xml")
+        panel.SaveFileDialog1.FileName = file
+        panel.ExportXml.PerformClick()
+        Assert.True(Ui.Pump(Function() Ui.Messages().Contains("Export completed")))
+        Return file
+    End Function
+
+    <Fact>
+    Public Sub SearchListsEnabledUsersAndExportWritesTheChosenColumnsUsersAndGroups()
+        Using main As New MyAdPort()
+            Dim panel As pc_export = SearchDomain(main, Domain)
+            Assert.Equal({"alice", "bob", "dobrien"}, Names(panel.results).Where(Function(n) {"alice", "bob", "carol", "dobrien"}.Contains(n)))
+            Assert.Equal({"Staff Security"}, Names(panel.grouplist).Where(Function(n) n.StartsWith("Staff")))
+            Assert.Equal({"All Staff"}, Names(panel.grouplist_nonsecurity).Where(Function(n) n.StartsWith("All")))
+            Assert.Contains("mail", Names(panel.cols))
+            Assert.Equal(panel.results.Items.Count & " users added", panel.ToolStripStatusLabel1.Text)
+            Assert.Equal(100, panel.ToolStripProgressBar1.Value)
+
+            ' The columns that the search preselects, and only the users selected in the list.
+            panel.rb_exportSelectedUsers.Checked = True
+            panel.results.SetSelected(panel.results.Items.IndexOf("bob"), True)
+            panel.cb_export_nonsecgroups.Checked = False
+            Dim file As String = Export(panel)
+            Dim users As New DataTable()
+            users.ReadXml(file)
+            Assert.Equal("ADResults", users.TableName)
+            Assert.Equal({"cn", "givenname", "samaccountname", "userprincipalname"}, users.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName).OrderBy(Function(c) c))
+            Assert.Equal({"bob"}, users.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("samaccountname"))))
+
+            ' The groups file holds the kinds whose boxes are checked.
+            Dim groupKinds = Function(f As String)
+                                 Dim groups As New DataTable()
+                                 groups.ReadXml(f.Replace(".xml", "_groups.xml"))
+                                 Assert.Equal("ADGroupResults", groups.TableName)
+                                 Return groups.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("samaccounttype"))).Distinct().OrderBy(Function(t) t).ToArray()
+                             End Function
+            Assert.Equal({"268435456"}, groupKinds(file))
+            panel.cb_export_secgroups.Checked = False
+            panel.cb_export_nonsecgroups.Checked = True
+            Assert.Equal({"268435457"}, groupKinds(Export(panel)))
+            panel.cb_export_secgroups.Checked = True
+            Assert.Equal({"268435456", "268435457"}, groupKinds(Export(panel)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AnUnreachableRootPathEndsInTheProgramsMessageAndALogEntry()
+        Using main As New MyAdPort()
+            Dim panel As pc_export = OpenPanel(Of pc_export)(main, main.btn_Export)
+            panel.rootPath.Text = "LDAP://nohost.invalid/DC=example,DC=com"
+            panel.btn_go.PerformClick()
+            Assert.True(Ui.Pump(Function() Ui.Messages().Any(Function(m) m.StartsWith("Unable to connect to domaincontroller"))))
+            Assert.Contains("Unable to connect to domaincontroller: LDAP://nohost.invalid", File.ReadAllText(Path.Combine(Here, "Logfiles", "error_log.txt")))
+        End Using
+    End Sub
+End Class

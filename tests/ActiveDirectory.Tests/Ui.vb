@@ -1,0 +1,82 @@
+Imports System.Reflection
+Imports System.Threading
+
+''' <summary>
+''' Runs the program's forms in a test: pumps their messages, and closes the message boxes that
+''' they show (from any thread), recording each box's text.
+''' </summary>
+Friend Module Ui
+    Private ReadOnly Shown As New List(Of String)
+    Private ReadOnly Seen As New HashSet(Of Form)
+    Private Closer As Thread
+    ''' <summary>What a closed box answers, such as Yes or No to a question.</summary>
+    Friend Answer As DialogResult = DialogResult.Yes
+
+    ''' <summary>The texts of the boxes closed since the last call, and forgets them.</summary>
+    Friend Function Messages() As List(Of String)
+        SyncLock Shown
+            Dim all As New List(Of String)(Shown)
+            Shown.Clear()
+            Return all
+        End SyncLock
+    End Function
+
+    Friend Sub StartClosingMessageBoxes()
+        If Closer IsNot Nothing Then Return
+        Closer = New Thread(AddressOf CloseLoop) With {.IsBackground = True}
+        Closer.Start()
+    End Sub
+
+    Private Sub CloseLoop()
+        Dim textField As FieldInfo = Nothing
+        Do
+            Thread.Sleep(50)
+            Try
+                ' A dialog may be shown again once it closed: forget the closed ones.
+                Seen.RemoveWhere(Function(x) Not x.Visible)
+                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                    If Not f.Visible OrElse Not f.Modal OrElse Seen.Contains(f) Then Continue For
+                    Dim accept As Button = FindButton(f)
+                    If accept IsNot Nothing Then
+                        ' A file dialog: take the file name that the test set on it.
+                        Seen.Add(f)
+                        f.BeginInvoke(Sub() accept.PerformClick())
+                        Continue For
+                    End If
+                    If f.GetType().Name <> "MessageBoxForm" Then Continue For
+                    If textField Is Nothing Then textField = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                    Seen.Add(f)
+                    SyncLock Shown
+                        Shown.Add(CStr(textField.GetValue(f)))
+                    End SyncLock
+                    Dim box As Form = f
+                    Dim result As DialogResult = Answer
+                    box.BeginInvoke(Sub() box.DialogResult = result)
+                Next
+            Catch ex As InvalidOperationException
+                ' The list of open forms changed while it was read: read it again.
+            End Try
+        Loop
+    End Sub
+
+    Private Function FindButton(ByVal parent As Control) As Button
+        For Each child As Control In parent.Controls
+            Dim found As Button = TryCast(child, Button)
+            If found IsNot Nothing AndAlso (found.Text = "Open" OrElse found.Text = "Save") Then Return found
+            found = FindButton(child)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>Pumps messages until the condition holds; False after the time limit.</summary>
+    Friend Function Pump(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 30) As Boolean
+        Dim limit As Date = Now.AddSeconds(seconds)
+        Do Until condition()
+            If Now > limit Then Return False
+            Application.DoEvents()
+            Thread.Sleep(20)
+        Loop
+        Return True
+    End Function
+End Module
