@@ -8,15 +8,17 @@ Public Class ExportTests
         Dim panel As pc_export = OpenPanel(Of pc_export)(main, main.btn_Export)
         panel.rootPath.Text = root
         panel.btn_go.PerformClick()
-        Assert.True(Ui.Pump(Function() panel.ToolStripStatusLabel1.Text.EndsWith("users added") AndAlso panel.grouplist_nonsecurity.Items.Count > 0))
+        ' Each search ends with its own message box.
+        Assert.True(Ui.Pump(Function() Ui.Messages().Where(Function(m) m.EndsWith("Entries Found")).Count() = 2))
         Return panel
     End Function
 
     Private Shared Function Export(ByVal panel As pc_export) As String
         Dim file As String = Path.Combine(Path.GetTempPath(), "export_" & Guid.NewGuid().ToString("N") & ".xml")
         panel.SaveFileDialog1.FileName = file
+        Ui.Forget()
         panel.ExportXml.PerformClick()
-        Assert.True(Ui.Pump(Function() Ui.Messages().Contains("Export completed")))
+        Ui.Expect("Export completed")
         Return file
     End Function
 
@@ -64,7 +66,7 @@ Public Class ExportTests
             Dim panel As pc_export = OpenPanel(Of pc_export)(main, main.btn_Export)
             panel.rootPath.Text = "LDAP://nohost.invalid/DC=example,DC=com"
             panel.btn_go.PerformClick()
-            Assert.True(Ui.Pump(Function() Ui.Messages().Any(Function(m) m.StartsWith("Unable to connect to domaincontroller"))))
+            Ui.Expect("Unable to connect to domaincontroller")
             Assert.Contains("Unable to connect to domaincontroller: LDAP://nohost.invalid", File.ReadAllText(Path.Combine(Here, "Logfiles", "error_log.txt")))
         End Using
     End Sub

@@ -15,7 +15,7 @@ Friend Module Fixtures
         main.Show()
         button.PerformClick()
         Application.DoEvents()
-        Ui.Messages()
+        Ui.Forget()
         Return DirectCast(main.Panel1.Controls(0), T)
     End Function
 

@@ -5,6 +5,7 @@ Public Class MainWindowTests
     Public Sub OpensOnExportAndEachButtonBringsItsPanelToTheFront()
         Using main As New MyAdPort()
             Ui.StartClosingMessageBoxes()
+            Ui.Forget()
             main.Show()
             Application.DoEvents()
             Assert.IsType(Of pc_export)(main.Panel1.Controls(0))

@@ -7,19 +7,31 @@ Imports System.Threading
 ''' </summary>
 Friend Module Ui
     Private ReadOnly Shown As New List(Of String)
-    Private ReadOnly Seen As New HashSet(Of Form)
+    Private ReadOnly Handled As New Dictionary(Of Form, Date)
+    Private ReadOnly Showing As New Dictionary(Of Form, Date)
     Private Closer As Thread
     ''' <summary>What a closed box answers, such as Yes or No to a question.</summary>
     Friend Answer As DialogResult = DialogResult.Yes
 
-    ''' <summary>The texts of the boxes closed since the last call, and forgets them.</summary>
+    ''' <summary>The texts of the boxes closed since the last call of Forget.</summary>
     Friend Function Messages() As List(Of String)
         SyncLock Shown
-            Dim all As New List(Of String)(Shown)
-            Shown.Clear()
-            Return all
+            Return New List(Of String)(Shown)
         End SyncLock
     End Function
+
+    Friend Sub Forget()
+        SyncLock Shown
+            Shown.Clear()
+        End SyncLock
+    End Sub
+
+    ''' <summary>Pumps messages until a box that starts with the text was closed.</summary>
+    Friend Sub Expect(ByVal text As String)
+        If Not Pump(Function() Messages().Any(Function(m) m.StartsWith(text))) Then
+            Assert.True(False, "No message box: " & text & "; boxes seen: " & String.Join(" | ", Messages()))
+        End If
+    End Sub
 
     Friend Sub StartClosingMessageBoxes()
         If Closer IsNot Nothing Then Return
@@ -32,20 +44,22 @@ Friend Module Ui
         Do
             Thread.Sleep(50)
             Try
-                ' A dialog may be shown again once it closed: forget the closed ones.
-                Seen.RemoveWhere(Function(x) Not x.Visible)
                 For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                    If Not f.Visible OrElse Not f.Modal OrElse Seen.Contains(f) Then Continue For
+                    ' A file dialog is shown again later: it is handled again once it had time to close.
+                    If Not f.Visible OrElse Not f.Modal OrElse (Handled.ContainsKey(f) AndAlso Now < Handled(f).AddSeconds(2)) Then Continue For
                     Dim accept As Button = FindButton(f)
                     If accept IsNot Nothing Then
-                        ' A file dialog: take the file name that the test set on it.
-                        Seen.Add(f)
+                        ' A file dialog: once it is up, take the file name that the test set on it.
+                        If Not Showing.ContainsKey(f) Then Showing(f) = Now
+                        If Now < Showing(f).AddMilliseconds(500) Then Continue For
+                        Showing.Remove(f)
+                        Handled(f) = Now
                         f.BeginInvoke(Sub() accept.PerformClick())
                         Continue For
                     End If
+                    Handled(f) = Now
                     If f.GetType().Name <> "MessageBoxForm" Then Continue For
                     If textField Is Nothing Then textField = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                    Seen.Add(f)
                     SyncLock Shown
                         Shown.Add(CStr(textField.GetValue(f)))
                     End SyncLock

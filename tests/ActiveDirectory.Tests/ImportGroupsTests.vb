@@ -1,0 +1,50 @@
+Public Class ImportGroupsTests
+    Private Shared ReadOnly Columns As String() = {"samaccountname", "samaccounttype", "grouptype", "instancetype", "mail", "member"}
+    Private Shared ReadOnly Ended As String() = {"COMPLETED: Group import complete", "Group import aborted", "Group import errors encountered"}
+
+    ''' <summary>Loads the file with Browse, selects every row and runs IMPORT GROUPS.</summary>
+    Private Shared Function Import(ByVal main As MyAdPort, ByVal file As String, Optional ByVal securityOu As String = "OU=Security Groups", Optional ByVal distributionOu As String = "OU=Distribution Groups") As pc_importgroups
+        Dim panel As pc_importgroups = OpenPanel(Of pc_importgroups)(main, main.btn_ImportGroups)
+        Assert.Equal(Domain, panel.rootPath.Text)
+        panel.OpenFileDialog1.FileName = file
+        panel.browse_btn.PerformClick()
+        panel.selectall.PerformClick()
+        panel.importMembers.Checked = False
+        panel.secSearchString.Text = securityOu
+        panel.nonsecSearchString.Text = distributionOu
+        panel.btn_import.PerformClick()
+        Assert.True(Ui.Pump(Function() Ended.Contains(panel.ToolStripStatusLabel1.Text)))
+        If panel.ToolStripStatusLabel1.Text = Ended(0) Then Ui.Expect("Groups imported")
+        Return panel
+    End Function
+
+    <Fact>
+    Public Sub ExistingGroupsAreSkippedAndTheUniversalDistributionGroupWithMailIsMailEnabled()
+        Dim file As String = WriteTable("ADGroupResults", Columns,
+            {"All Staff", "268435457", "8", "4", "all.staff@example.com", ""},
+            {"Staff Security", "268435456", "-2147483646", "4", "", ""})
+        Dim journalBefore As Integer = JournalLines().Length
+        Using main As New MyAdPort()
+            Assert.Equal(Ended(0), Import(main, file).ToolStripStatusLabel1.Text)
+        End Using
+        Assert.Equal({"Enable-DistributionGroup" & vbTab & "Identity=All Staff" & vbTab & "Alias=all.staff"}, JournalLines().Skip(journalBefore))
+        Assert.Single(Search("(cn=All Staff)"))
+        Assert.Single(Search("(cn=Staff Security)"))
+    End Sub
+
+    <Fact>
+    Public Sub ARowWithoutAMandatoryValueIsSkippedAndAnEmptyOuBoxAborts()
+        Dim name As String = "g" & Run
+        Dim file As String = WriteTable("ADGroupResults", Columns, {name, "268435456", "", "4", "", ""})
+        Using main As New MyAdPort()
+            Import(main, file)
+            Assert.Contains("Mandatory 'grouptype' value is missing, skipping this group", Ui.Messages())
+            Assert.Empty(Search("(cn=" & name & ")"))
+
+            Assert.Equal(Ended(1), Import(main, file, securityOu:="").ToolStripStatusLabel1.Text)
+            Assert.Contains("No destination OU provided for the security groups. Please check your destination ou for Security Groups", Ui.Messages())
+            Assert.Equal(Ended(1), Import(main, file, distributionOu:="").ToolStripStatusLabel1.Text)
+            Assert.Contains("No destination OU provided for the distribution groups. Please check your destination ou for Distribution Groups", Ui.Messages())
+        End Using
+    End Sub
+End Class
