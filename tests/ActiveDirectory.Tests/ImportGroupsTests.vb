@@ -8,7 +8,10 @@ Public Class ImportGroupsTests
         Assert.Equal(Domain, panel.rootPath.Text)
         panel.OpenFileDialog1.FileName = file
         panel.browse_btn.PerformClick()
+        Application.DoEvents()
         panel.selectall.PerformClick()
+        Application.DoEvents()
+        Assert.Equal(panel.importresults.Rows.Count, panel.importresults.SelectedRows.Count)
         panel.importMembers.Checked = False
         panel.secSearchString.Text = securityOu
         panel.nonsecSearchString.Text = distributionOu

@@ -12,7 +12,10 @@ Public Class ImportUsersTests
         Assert.Equal(Domain, panel.rootPath.Text)
         panel.OpenFileDialog1.FileName = file
         panel.browse_btn.PerformClick()
+        Application.DoEvents()
         panel.selectall.PerformClick()
+        Application.DoEvents()
+        Assert.Equal(panel.importresults.Rows.Count, panel.importresults.SelectedRows.Count)
         panel.createMailboxes.Checked = False
         panel.searchString.Text = ou
         panel.btn_import.PerformClick()
