@@ -6,8 +6,11 @@
 set -e
 here=$(cd "$(dirname "$0")" && pwd)
 data=${DIRECTORY_DATA:-/tmp/myadport-directory}
-[ -f "$data/slapd.pid" ] && kill "$(cat "$data/slapd.pid")" 2>/dev/null && sleep 1
-pkill -x slapd 2>/dev/null && sleep 1 || true
+pkill -x slapd 2>/dev/null || true
+for i in $(seq 1 50); do
+    pgrep -x slapd > /dev/null || break
+    sleep 0.2
+done
 # Mono takes all that follows LDAP:// up to the first '/' for the host, so the paths that name no
 # host (LDAP://RootDSE, and the naming contexts that the program reads from it) go to a host of that
 # name: they name this machine here.
