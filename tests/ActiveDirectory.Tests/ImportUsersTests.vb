@@ -7,7 +7,7 @@ Public Class ImportUsersTests
     End Function
 
     ''' <summary>Loads the file with Browse, selects every row and runs IMPORT USERS into the OU.</summary>
-    Friend Shared Function Import(ByVal main As MyAdPort, ByVal file As String, ByVal ou As String) As pc_import
+    Private Shared Function Import(ByVal main As MyAdPort, ByVal file As String, ByVal ou As String) As pc_import
         Dim panel As pc_import = OpenPanel(Of pc_import)(main, main.btn_Import)
         Assert.Equal(Domain, panel.rootPath.Text)
         panel.OpenFileDialog1.FileName = file

@@ -10,8 +10,6 @@ Friend Module Ui
     Private ReadOnly Handled As New Dictionary(Of Form, Date)
     Private ReadOnly Showing As New Dictionary(Of Form, Date)
     Private Closer As Thread
-    ''' <summary>What a closed box answers, such as Yes or No to a question.</summary>
-    Friend Answer As DialogResult = DialogResult.Yes
 
     ''' <summary>The texts of the boxes closed since the last call of Forget.</summary>
     Friend Function Messages() As List(Of String)
@@ -63,9 +61,9 @@ Friend Module Ui
                     SyncLock Shown
                         Shown.Add(CStr(textField.GetValue(f)))
                     End SyncLock
+                    ' Yes closes a box that only informs, and answers a question with Yes.
                     Dim box As Form = f
-                    Dim result As DialogResult = Answer
-                    box.BeginInvoke(Sub() box.DialogResult = result)
+                    box.BeginInvoke(Sub() box.DialogResult = DialogResult.Yes)
                 Next
             Catch ex As InvalidOperationException
                 ' The list of open forms changed while it was read: read it again.
