@@ -44,34 +44,38 @@ Public Class errorHandler
 
     'write in the error
     Public Sub appendError(ByVal whichError As Exception, Optional ByVal additionalInfo As String = "")
-        checkAndCopyLogsize()
-        Dim t1 As DateTime = Now
-        'make sure that the file is not in use already
-        Do While FileInUse(m_errorLogLocation) = True
-            If Now.AddSeconds(-30) >= t1 Then
-                'stop waiting for the release of the file after 30 seconds
-                Exit Do
+        ' The user and group searches can fail at once: one writer at a time keeps the second
+        ' from failing on the file that the first holds open.
+        SyncLock PadLock
+            checkAndCopyLogsize()
+            Dim t1 As DateTime = Now
+            'make sure that the file is not in use already
+            Do While FileInUse(m_errorLogLocation) = True
+                If Now.AddSeconds(-30) >= t1 Then
+                    'stop waiting for the release of the file after 30 seconds
+                    Exit Do
+                End If
+            Loop
+
+            Dim errorLogFile As IO.StreamWriter
+            errorLogFile = IO.File.AppendText(m_errorLogLocation)
+            errorLogFile.Write(Now.ToLongDateString & " " & Now.ToShortTimeString & vbCrLf)
+
+            'write that we have run into an error
+            If whichError IsNot Nothing Then
+                errorLogFile.WriteLine(whichError.Message & vbCrLf)
+                errorLogFile.WriteLine("Source: ")
+                errorLogFile.WriteLine(whichError.StackTrace & vbCrLf)
             End If
-        Loop
 
-        Dim errorLogFile As IO.StreamWriter
-        errorLogFile = IO.File.AppendText(m_errorLogLocation)
-        errorLogFile.Write(Now.ToLongDateString & " " & Now.ToShortTimeString & vbCrLf)
+            If additionalInfo.Length > 0 Then
+                errorLogFile.WriteLine("Extra info: ")
+                errorLogFile.WriteLine(additionalInfo & vbCrLf)
+            End If
 
-        'write that we have run into an error
-        If whichError IsNot Nothing Then
-            errorLogFile.WriteLine(whichError.Message & vbCrLf)
-            errorLogFile.WriteLine("Source: ")
-            errorLogFile.WriteLine(whichError.StackTrace & vbCrLf)
-        End If
-
-        If additionalInfo.Length > 0 Then
-            errorLogFile.WriteLine("Extra info: ")
-            errorLogFile.WriteLine(additionalInfo & vbCrLf)
-        End If
-
-        errorLogFile.WriteLine("___________________________" & vbCrLf)
-        errorLogFile.Close()
+            errorLogFile.WriteLine("___________________________" & vbCrLf)
+            errorLogFile.Close()
+        End SyncLock
     End Sub
 
 #Region "checkLogFileSize"
