@@ -20,7 +20,7 @@ done
 rm -rf "$data" && mkdir -p "$data"
 sed -e "s|@HERE@|$here|g" -e "s|@DATA@|$data|g" "$here/slapd.conf" > "$data/slapd.conf"
 slapadd -q -f "$data/slapd.conf" -l "$here/seed.ldif"
-slapd -f "$data/slapd.conf" -h "ldap://127.0.0.1:389/"
+slapd -f "$data/slapd.conf" -h "ldap://127.0.0.1:389/" < /dev/null
 for i in $(seq 1 50); do
     ldapsearch -x -H ldap://127.0.0.1:389/ -b "" -s base defaultNamingContext >/dev/null 2>&1 && exit 0
     sleep 0.2
