@@ -10,11 +10,13 @@ Public Class ExportTests
         panel.btn_go.PerformClick()
         ' Each search ends with its own message box.
         Assert.True(Ui.Pump(Function() Ui.Messages().Where(Function(m) m.EndsWith("Entries Found")).Count() = 2))
+        Ui.Settle()
         Return panel
     End Function
 
     Private Shared Function Export(ByVal panel As pc_export) As String
-        Dim file As String = Path.Combine(Path.GetTempPath(), "export_" & Guid.NewGuid().ToString("N") & ".xml")
+        Dim file As String = Path.Combine(Files, "export_" & Guid.NewGuid().ToString("N") & ".xml")
+        panel.SaveFileDialog1.InitialDirectory = Files
         panel.SaveFileDialog1.FileName = file
         Ui.Forget()
         panel.ExportXml.PerformClick()
@@ -66,7 +68,8 @@ Public Class ExportTests
             Dim panel As pc_export = OpenPanel(Of pc_export)(main, main.btn_Export)
             panel.rootPath.Text = "LDAP://nohost.invalid/DC=example,DC=com"
             panel.btn_go.PerformClick()
-            Ui.Expect("Unable to connect to domaincontroller")
+            ' The user search and the group search each report it.
+            Assert.True(Ui.Pump(Function() Ui.Messages().Where(Function(m) m.StartsWith("Unable to connect to domaincontroller")).Count() >= 2), String.Join(" | ", Ui.Messages()))
             Assert.Contains("Unable to connect to domaincontroller: LDAP://nohost.invalid", File.ReadAllText(Path.Combine(Here, "Logfiles", "error_log.txt")))
         End Using
     End Sub

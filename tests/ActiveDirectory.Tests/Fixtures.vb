@@ -8,10 +8,13 @@ Friend Module Fixtures
     ''' <summary>Tells this run's entries from those that an earlier run left in the directory.</summary>
     Friend ReadOnly Run As String = Guid.NewGuid().ToString("N").Substring(0, 6)
     Friend ReadOnly Here As String = Path.GetDirectoryName(GetType(MyAdPort).Assembly.Location)
+    ''' <summary>The folder of the files that the tests write; the file dialogs open in it.</summary>
+    Friend ReadOnly Files As String = Directory.CreateDirectory(Path.Combine(Here, "files")).FullName
 
     ''' <summary>Opens the main window and brings the panel of the given button to the front.</summary>
     Friend Function OpenPanel(Of T As Control)(ByVal main As MyAdPort, ByVal button As Button) As T
         Ui.StartClosingMessageBoxes()
+        Ui.Settle()
         main.Show()
         button.PerformClick()
         Application.DoEvents()
@@ -28,7 +31,7 @@ Friend Module Fixtures
         For Each r As String() In rows
             table.Rows.Add(r)
         Next
-        Dim file As String = Path.Combine(Path.GetTempPath(), tableName & "_" & Guid.NewGuid().ToString("N") & ".xml")
+        Dim file As String = Path.Combine(Files, tableName & "_" & Guid.NewGuid().ToString("N") & ".xml")
         table.WriteXml(file, XmlWriteMode.WriteSchema, False)
         Return file
     End Function

@@ -34,6 +34,7 @@ Public Class MailboxTests
     <Fact>
     Public Sub ACmdletThatFailsIsLoggedAndReported()
         Ui.StartClosingMessageBoxes()
+        Ui.Settle()
         Ui.Forget()
         Dim accounts As New List(Of NewMailAccount) From {New NewMailAccount("", "nobody")}
         Assert.Empty(Journaled(Sub() CreateMailbox.EnableMultipleExchangeAccounts(accounts)))

@@ -31,6 +31,23 @@ Friend Module Ui
         End If
     End Sub
 
+    ''' <summary>
+    ''' Pumps until no message box has been open for a moment. Under Mono a box that another thread
+    ''' closes posts a quit message to this thread, and the next dialog shown here would end at once;
+    ''' pumping takes that message first.
+    ''' </summary>
+    Friend Sub Settle()
+        Dim quiet As Date = Now.AddMilliseconds(300)
+        Pump(Function()
+                 Try
+                     If Application.OpenForms.Cast(Of Form).ToList().Any(Function(f) f.GetType().Name = "MessageBoxForm") Then quiet = Now.AddMilliseconds(300)
+                 Catch ex As InvalidOperationException
+                     quiet = Now.AddMilliseconds(300)
+                 End Try
+                 Return Now > quiet
+             End Function)
+    End Sub
+
     Friend Sub StartClosingMessageBoxes()
         If Closer IsNot Nothing Then Return
         Closer = New Thread(AddressOf CloseLoop) With {.IsBackground = True}
@@ -65,8 +82,8 @@ Friend Module Ui
                     Dim box As Form = f
                     box.BeginInvoke(Sub() box.DialogResult = DialogResult.Yes)
                 Next
-            Catch ex As InvalidOperationException
-                ' The list of open forms changed while it was read: read it again.
+            Catch ex As Exception
+                ' A form changed or closed while it was read: read them again.
             End Try
         Loop
     End Sub
