@@ -5,6 +5,7 @@ Public Class MainWindowTests
     Public Sub OpensOnExportAndEachButtonBringsItsPanelToTheFront()
         Using main As New MyAdPort()
             Ui.StartClosingMessageBoxes()
+            Ui.Settle()
             Ui.Forget()
             main.Show()
             Application.DoEvents()
