@@ -22,6 +22,14 @@ Friend Module Fixtures
         Return DirectCast(main.Panel1.Controls(0), T)
     End Function
 
+    ''' <summary>Chooses the file in the file dialog of a panel's Browse button, as a user does.</summary>
+    Friend Sub Browse(ByVal dialog As OpenFileDialog, ByVal button As Button, ByVal box As TextBox, ByVal file As String)
+        dialog.InitialDirectory = Files
+        dialog.FileName = file
+        button.PerformClick()
+        Assert.Equal(file, box.Text)
+    End Sub
+
     ''' <summary>Writes a table to an XML file with its schema, as the Export panel does.</summary>
     Friend Function WriteTable(ByVal tableName As String, ByVal columns As String(), ParamArray rows As String()()) As String
         Dim table As New DataTable(tableName)

@@ -6,10 +6,7 @@ Public Class ImportGroupsTests
     Private Shared Function Import(ByVal main As MyAdPort, ByVal file As String, Optional ByVal securityOu As String = "OU=Security Groups", Optional ByVal distributionOu As String = "OU=Distribution Groups") As pc_importgroups
         Dim panel As pc_importgroups = OpenPanel(Of pc_importgroups)(main, main.btn_ImportGroups)
         Assert.Equal(Domain, panel.rootPath.Text)
-        panel.OpenFileDialog1.InitialDirectory = Files
-        panel.OpenFileDialog1.FileName = file
-        panel.browse_btn.PerformClick()
-        Assert.Equal(file, panel.importfile.Text)
+        Browse(panel.OpenFileDialog1, panel.browse_btn, panel.importfile, file)
         Application.DoEvents()
         panel.selectall.PerformClick()
         Application.DoEvents()

@@ -10,10 +10,7 @@ Public Class ImportUsersTests
     Private Shared Function Import(ByVal main As MyAdPort, ByVal file As String, ByVal ou As String) As pc_import
         Dim panel As pc_import = OpenPanel(Of pc_import)(main, main.btn_Import)
         Assert.Equal(Domain, panel.rootPath.Text)
-        panel.OpenFileDialog1.InitialDirectory = Files
-        panel.OpenFileDialog1.FileName = file
-        panel.browse_btn.PerformClick()
-        Assert.Equal(file, panel.importfile.Text)
+        Browse(panel.OpenFileDialog1, panel.browse_btn, panel.importfile, file)
         Application.DoEvents()
         panel.selectall.PerformClick()
         Application.DoEvents()
