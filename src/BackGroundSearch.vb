@@ -123,6 +123,10 @@ Public Class BackGroundSearch
                 RaiseEvent ResultFound(result)
                 returnCount += 1
             Next
+            ' Every entry was handed on: release the results and the connection.
+            results.Dispose()
+            dSearch.Dispose()
+            de.Dispose()
             RaiseEvent SearchCompleted(returnCount)
         Catch ex As Exception
             Throw ex
@@ -160,6 +164,9 @@ Public Class BackGroundSearch
                 RaiseEvent GroupResultFound(result)
                 returnCount += 1
             Next
+            results.Dispose()
+            dSearch.Dispose()
+            de.Dispose()
             RaiseEvent GroupSearchCompleted(returnCount)
         Catch ex As Exception
             Throw ex

@@ -31,6 +31,11 @@ Public Class pc_export
 
     Private Sub ExportXml_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExportXml.Click
         Dim wFilePath As String = ""
+        ' The tables are made when a search starts: before that there is nothing to export.
+        If myTable Is Nothing Then
+            MessageBox.Show("Please run a search first")
+            Return
+        End If
         If SaveFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             wFilePath = SaveFileDialog1.FileName
 
@@ -53,9 +58,9 @@ Public Class pc_export
                 Dim lstRows As New List(Of DataRow)
                 Dim uname As String
                 For Each drow As DataRow In tmpTable.Rows
-                    ' The match is by samaccountname, so that column has to be among the selected
-                    ' columns.
-                    uname = drow("samaccountname")
+                    ' The match is by samaccountname, read from the same row of the search's table,
+                    ' so that column need not be among the selected columns.
+                    uname = myTable.Rows(tmpTable.Rows.IndexOf(drow))("samaccountname")
                     If Not results.SelectedItems.Contains(uname) Then
                         Try
                             lstRows.Add(drow) ''... add to the removal list
@@ -236,19 +241,22 @@ Public Class pc_export
 
     Private Sub bkg_SearchCompleted(ByVal entriesFound As Integer) Handles bkg.SearchCompleted
         ' Preselects common naming columns when they were found, so an export made without
-        ' choosing columns still includes them.
-        If cols.Items.IndexOf("givenname") > -1 Then
-            cols.SetSelected(cols.Items.IndexOf("givenname".ToLower), True)
-        End If
-        If cols.Items.IndexOf("cn") > -1 Then
-            cols.SetSelected(cols.Items.IndexOf("cn".ToLower), True)
-        End If
-        If cols.Items.IndexOf("samaccountname") > -1 Then
-            cols.SetSelected(cols.Items.IndexOf("samaccountname".ToLower), True)
-        End If
-        If cols.Items.IndexOf("userprincipalname") > -1 Then
-            cols.SetSelected(cols.Items.IndexOf("userprincipalname".ToLower), True)
-        End If
+        ' choosing columns still includes them. Raised on the search thread, so the list box is
+        ' changed through Invoke.
+        Me.Invoke(New MethodInvoker(Sub()
+                                        If cols.Items.IndexOf("givenname") > -1 Then
+                                            cols.SetSelected(cols.Items.IndexOf("givenname".ToLower), True)
+                                        End If
+                                        If cols.Items.IndexOf("cn") > -1 Then
+                                            cols.SetSelected(cols.Items.IndexOf("cn".ToLower), True)
+                                        End If
+                                        If cols.Items.IndexOf("samaccountname") > -1 Then
+                                            cols.SetSelected(cols.Items.IndexOf("samaccountname".ToLower), True)
+                                        End If
+                                        If cols.Items.IndexOf("userprincipalname") > -1 Then
+                                            cols.SetSelected(cols.Items.IndexOf("userprincipalname".ToLower), True)
+                                        End If
+                                    End Sub))
 
         ''--------------------- refresh the dataview
         Try
