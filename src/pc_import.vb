@@ -54,6 +54,8 @@ Public Class pc_import
     End Sub
 
     Private Sub btn_import_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_import.Click
+        ' A click while an import still runs is ignored: it would reset that run's counter and list.
+        If Me.ADCreateWorker.IsBusy Then Return
         If Me.importresults.SelectedRows.Count <= 0 Then
             MessageBox.Show("No rows selected to import")
             Return
@@ -89,6 +91,27 @@ Public Class pc_import
             Me.rootPath.Text = serverLdap
         End If
     End Sub
+
+    ''' <summary>
+    ''' The credential boxes are enabled only while integrated authentication is off.
+    ''' </summary>
+    Private Sub CB_intauth_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CB_intauth.CheckedChanged
+        tb_username.Enabled = Not CB_intauth.Checked
+        tb_password.Enabled = Not CB_intauth.Checked
+    End Sub
+
+    ''' <summary>
+    ''' An entry for the path that binds with the typed user and password when integrated
+    ''' authentication is off. The entries found or added through it bind the same way.
+    ''' </summary>
+    Private Function NewEntry(ByVal LDAPPath As String) As DirectoryEntry
+        Dim entry As New DirectoryEntry(LDAPPath)
+        If CB_intauth.Checked = False Then
+            entry.Username = tb_username.Text
+            entry.Password = tb_password.Text
+        End If
+        Return entry
+    End Function
     ''' <summary>
     ''' Writes one string attribute. Null or empty values are skipped, so blank cells never clear or
     ''' add anything. A value containing ";" is split into several values, e.g. "a;b" is written as
@@ -465,7 +488,7 @@ Public Class pc_import
     Public Function Search_OU(ByVal LDAPPath As String, ByVal ObjectName As String) As String
 
         Try
-            Dim ouEntry As DirectoryEntry = New DirectoryEntry(LDAPPath)
+            Dim ouEntry As DirectoryEntry = NewEntry(LDAPPath)
             Dim ouSearch As DirectorySearcher = New DirectorySearcher(ouEntry)
 
 
@@ -485,7 +508,7 @@ Public Class pc_import
     End Function
     Private Function Create_OU(ByVal OU As String, ByVal LDAPPath As String) As Boolean
         Try
-            Dim Parent As New DirectoryEntry(LDAPPath)
+            Dim Parent As DirectoryEntry = NewEntry(LDAPPath)
             ' The new OU is created directly under LDAPPath, not under whatever subtree Search_OU
             ' covered. Any failure, including an existing name or a bad path, returns False.
             Dim Child As DirectoryEntry = Parent.Children.Add(String.Format("ou={0}", OU), "OrganizationalUnit")
@@ -507,7 +530,7 @@ Public Class pc_import
             ObjectName = ObjectName.Substring(3)
         End If
         Try
-            Dim ouEntry As DirectoryEntry = New DirectoryEntry(LDAPPath)
+            Dim ouEntry As DirectoryEntry = NewEntry(LDAPPath)
             Dim ouSearch As DirectorySearcher = New DirectorySearcher(ouEntry)
 
 
@@ -643,6 +666,11 @@ Public Class pc_import
 
     End Sub
     Private Sub statStringChanged(ByVal newStatus As String) Handles Me.StatusStringChanged
+        ' The worker raises the event on its own thread: the label is set on the panel's thread.
+        If Me.InvokeRequired Then
+            Me.Invoke(New StatusStringChangedEventHandler(AddressOf statStringChanged), newStatus)
+            Return
+        End If
         Me.ToolStripStatusLabel1.Text = newStatus
     End Sub
 

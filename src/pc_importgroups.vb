@@ -9,9 +9,9 @@ Imports System.Xml
 Public Class pc_importgroups
 
     ''' <summary>
-    ''' This counter is shared by all instances and reset at the start of each import. In this class
-    ''' only SetADProperty increments it, so commit or member failures do not change the final
-    ''' status.
+    ''' This counter is shared by all instances and reset at the start of each import. SetADProperty,
+    ''' a failed group commit and a failed row increment it, so the final status reports them;
+    ''' member failures are only logged.
     ''' </summary>
     Private Shared errorCounter As Integer = 0
     Public Shared mErrorHandler As errorHandler = errorHandler.GetSingleton()
@@ -60,6 +60,8 @@ Public Class pc_importgroups
     Private actionAborted As Boolean = False
 
     Private Sub btn_import_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_import.Click
+        ' A click while an import still runs is ignored: it would reset that run's counter and list.
+        If ADCreateWorker.IsBusy Then Return
         If importresults.SelectedRows.Count > 0 Then
             ' Initialize counter of the number of AD errors encountered
             errorCounter = 0
@@ -88,6 +90,27 @@ Public Class pc_importgroups
             rootPath.Text = rootDir
         End If
     End Sub
+
+    ''' <summary>
+    ''' The credential boxes are enabled only while integrated authentication is off.
+    ''' </summary>
+    Private Sub CB_intauth_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CB_intauth.CheckedChanged
+        tb_username.Enabled = Not CB_intauth.Checked
+        tb_password.Enabled = Not CB_intauth.Checked
+    End Sub
+
+    ''' <summary>
+    ''' An entry for the path that binds with the typed user and password when integrated
+    ''' authentication is off. The entries found or added through it bind the same way.
+    ''' </summary>
+    Private Function NewEntry(ByVal LDAPPath As String) As DirectoryEntry
+        Dim entry As New DirectoryEntry(LDAPPath)
+        If CB_intauth.Checked = False Then
+            entry.Username = tb_username.Text
+            entry.Password = tb_password.Text
+        End If
+        Return entry
+    End Function
 
     ''' <summary>
     ''' Adds or overwrites a directory attribute from a string. Semicolons separate multiple values.
@@ -279,8 +302,8 @@ Public Class pc_importgroups
         Try
             highestLevel = New DirectoryEntry(ouString)
 
-            ' These credentials are set only on highestLevel and the group entries. The helper
-            ' searches create their own DirectoryEntry without them.
+            ' The helper searches bind through NewEntry with the same credentials, so the OU
+            ' entries that the groups are added to carry them too.
             If CB_intauth.Checked = False Then
                 highestLevel.Username = tb_username.Text
                 highestLevel.Password = tb_password.Text
@@ -364,6 +387,7 @@ Public Class pc_importgroups
                         ' progress report, and Finally still closes newGroup.
                         newGroup.CommitChanges()
                     Catch ex As Exception
+                        errorCounter += 1
                         mErrorHandler.appendError(ex, "Error while creating the group account (" & CN & ")")
                         Continue For
                     Finally
@@ -392,6 +416,7 @@ Public Class pc_importgroups
                 ADCreateWorker.ReportProgress((currentimport / ImportCounter) * 100)
 
             Catch ex As Exception
+                errorCounter += 1
                 mErrorHandler.appendError(ex, "Error while creating the group account (" & CN & ")")
             End Try
         Next
@@ -419,7 +444,7 @@ Public Class pc_importgroups
                 sGroupPath = row.Cells("samaccountname").Value.ToString()
 
                 RaiseEvent StatusStringChanged("Importing group members from " & sGroupPath & " ( " & currentimport & " of " & ImportCounter & " )")
-                Dim objRootDSE = New DirectorySearcher(New DirectoryEntry(ouString))
+                Dim objRootDSE = New DirectorySearcher(NewEntry(ouString))
                 objRootDSE.PageSize = 5
                 objRootDSE.ServerTimeLimit = New TimeSpan(0, 10, 0)
                 ' Groups are created with CN equal to their sAMAccountName, so the second pass
@@ -457,59 +482,65 @@ Public Class pc_importgroups
 
                     For intMember As Integer = 0 To sGroupMembers.GetUpperBound(0)
                         Dim activeMember As String = sGroupMembers(intMember)
-                        Dim tmpArray() As String = activeMember.Split(",")
-                        ' Each member is expected in DN form. The text before the first comma
-                        ' loses its first three characters, e.g. "CN=Jan,OU=Users,DC=corp" gives
-                        ' "Jan".
-                        Dim userName As String = tmpArray(0).Substring(3)
+                        ' A member that fails is logged, and the next members and groups still run.
+                        Try
+                            Dim tmpArray() As String = activeMember.Split(",")
+                            ' Each member is expected in DN form. The text before the first comma
+                            ' loses its first three characters, e.g. "CN=Jan,OU=Users,DC=corp" gives
+                            ' "Jan".
+                            Dim userName As String = tmpArray(0).Substring(3)
 
-                        ' find username
-                        Dim userFound As Boolean = False
-                        Dim currentUser As DirectoryEntry = findUserName(userName)
+                            ' find username
+                            Dim userFound As Boolean = False
+                            Dim currentUser As DirectoryEntry = findUserName(userName)
 
-                        ' Check if the user is not already a member of the group
-                        If Not IsNothing(currentUser) Then
-                            ' Search the user in the group membership of the group
-                            Dim Members As Object = activeGroupDomainEntry.Invoke("Members", Nothing)
-                            Dim tmpEntry As DirectoryEntry
-                            For Each Membership As Object In Members
-                                'Get group members in "tmpEntry"...
-                                tmpEntry = New DirectoryEntry(Membership)
+                            ' Check if the user is not already a member of the group
+                            If Not IsNothing(currentUser) Then
+                                ' Search the user in the group membership of the group
+                                Dim Members As Object = activeGroupDomainEntry.Invoke("Members", Nothing)
+                                Dim tmpEntry As DirectoryEntry
+                                For Each Membership As Object In Members
+                                    'Get group members in "tmpEntry"...
+                                    tmpEntry = New DirectoryEntry(Membership)
 
-                                Dim userNamesTemp As String = tmpEntry.Name
+                                    Dim userNamesTemp As String = tmpEntry.Name
 
-                                If Not userNamesTemp = currentUser.Name Then
-                                    userFound = False
-                                    Continue For
+                                    If Not userNamesTemp = currentUser.Name Then
+                                        userFound = False
+                                        Continue For
+                                    Else
+                                        userFound = True
+                                        Exit For
+                                    End If
+                                Next
+                            End If
+                            If userFound = False Then
+                                Dim DistinguishedName As String = findUserDN(userName)
+                                If DistinguishedName.Length > 0 Then
+                                    RaiseEvent StatusStringChanged("Adding " & userName & " to " & sGroupPath)
+                                    Try
+                                        activeGroupDomainEntry.Invoke("Add", New Object() {DistinguishedName})
+                                    Catch e As Exception
+                                        mErrorHandler.appendError(e, "Unable to add the member: " & userName)
+                                        objRootDSE.Dispose()
+                                        activeGroupDomainEntry.Close()
+                                    End Try
                                 Else
-                                    userFound = True
-                                    Exit For
-                                End If
-                            Next
-                        End If
-                        If userFound = False Then
-                            Dim DistinguishedName As String = findUserDN(userName)
-                            If DistinguishedName.Length > 0 Then
-                                RaiseEvent StatusStringChanged("Adding " & userName & " to " & sGroupPath)
-                                Try
-                                    activeGroupDomainEntry.Invoke("Add", New Object() {DistinguishedName})
-                                Catch e As Exception
-                                    mErrorHandler.appendError(e, "Unable to add the member: " & userName)
+                                    mErrorHandler.appendError(Nothing, "Member not found: " & userName)
                                     objRootDSE.Dispose()
                                     activeGroupDomainEntry.Close()
-                                End Try
-                            Else
-                                mErrorHandler.appendError(Nothing, "Member not found: " & userName)
-                                objRootDSE.Dispose()
-                                activeGroupDomainEntry.Close()
+                                End If
                             End If
-                        End If
+                        Catch memberEx As Exception
+                            mErrorHandler.appendError(memberEx, "Unable to add the member: " & activeMember)
+                        End Try
 
                     Next
                     'Gracefully close the searchresult
                     activeGroupDomainEntry.Close()
                 End If
                 'Gracefully close the searchresult
+                seResults.Dispose()
                 objRootDSE.Dispose()
             Next
         End If
@@ -530,7 +561,7 @@ Public Class pc_importgroups
         Try
 
             'Binds to a specified path in Active Directory.
-            Dim dir As DirectoryEntry = New DirectoryEntry(LDAPPath)
+            Dim dir As DirectoryEntry = NewEntry(LDAPPath)
 
             'Creates a Directory Searcher Object     
             Dim searcher As DirectorySearcher = New DirectorySearcher(dir)
@@ -555,7 +586,7 @@ Public Class pc_importgroups
         Try
 
             'Binds to a specified path in Active Directory.
-            Dim dir As DirectoryEntry = New DirectoryEntry(LDAPPath)
+            Dim dir As DirectoryEntry = NewEntry(LDAPPath)
 
             'Creates a Directory Searcher Object     
             Dim searcher As DirectorySearcher = New DirectorySearcher(dir)
@@ -582,7 +613,7 @@ Public Class pc_importgroups
     ''' </summary>
     Private Function Create_OU(ByVal OU As String, ByVal LDAPPath As String) As Boolean
         Try
-            Dim ADSI_Connection As DirectoryEntry = New DirectoryEntry(LDAPPath)
+            Dim ADSI_Connection As DirectoryEntry = NewEntry(LDAPPath)
             Dim ADSI_OU As DirectoryEntry = ADSI_Connection.Children.Add(String.Format("ou={0}", OU), "OrganizationalUnit")
             ADSI_OU.CommitChanges()
 
@@ -618,7 +649,7 @@ Public Class pc_importgroups
     ''' </summary>
     Private Function findUserDN(ByVal userCN As String, Optional ByVal LDAPPath As String = "") As String
         Try
-            Dim parentOU As New DirectoryEntry(LDAPPath)
+            Dim parentOU As DirectoryEntry = NewEntry(LDAPPath)
             Dim search As New DirectorySearcher(parentOU)
             search.Filter = String.Format("(cn={0})", EscapeLdapFilterValue(userCN))
             search.SearchScope = DirectoryServices.SearchScope.Subtree
@@ -636,7 +667,7 @@ Public Class pc_importgroups
     ''' </summary>
     Private Function findUserName(ByVal userCN As String, Optional ByVal LDAPPath As String = "") As DirectoryEntry
         Try
-            Dim parentOU As New DirectoryEntry(LDAPPath)
+            Dim parentOU As DirectoryEntry = NewEntry(LDAPPath)
             Dim search As New DirectorySearcher(parentOU)
             search.Filter = String.Format("(cn={0})", EscapeLdapFilterValue(userCN))
             search.SearchScope = DirectoryServices.SearchScope.Subtree
@@ -687,7 +718,7 @@ Public Class pc_importgroups
 
     Public Function CheckGroupExistance(ByVal LDAPPath As String, ByVal ObjectName As String) As Boolean
         Try
-            Dim parentOU As New DirectoryEntry(LDAPPath)
+            Dim parentOU As DirectoryEntry = NewEntry(LDAPPath)
             'Instantiate a new DirectorySearcher with DirectoryEntry
             Dim search As New DirectorySearcher(parentOU)
             ' Matches either attribute, e.g. "(|(cn=Sales)(samAccountName=Sales))".
@@ -774,6 +805,11 @@ Public Class pc_importgroups
     End Sub
 
     Private Sub statStringChanged(ByVal newStatus As String) Handles Me.StatusStringChanged
+        ' The worker raises the event on its own thread: the label is set on the panel's thread.
+        If InvokeRequired Then
+            Invoke(New StatusStringChangedEventHandler(AddressOf statStringChanged), newStatus)
+            Return
+        End If
         ToolStripStatusLabel1.Text = newStatus
     End Sub
 

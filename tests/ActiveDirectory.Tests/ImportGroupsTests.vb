@@ -3,7 +3,7 @@ Public Class ImportGroupsTests
     Private Shared ReadOnly Ended As String() = {"COMPLETED: Group import complete", "Group import aborted", "Group import errors encountered"}
 
     ''' <summary>Loads the file with Browse, selects every row and runs IMPORT GROUPS.</summary>
-    Private Shared Function Import(ByVal main As MyAdPort, ByVal file As String, Optional ByVal securityOu As String = "OU=Security Groups", Optional ByVal distributionOu As String = "OU=Distribution Groups") As pc_importgroups
+    Private Shared Function Import(ByVal main As MyAdPort, ByVal file As String, Optional ByVal securityOu As String = "OU=Security Groups", Optional ByVal distributionOu As String = "OU=Distribution Groups", Optional ByVal members As Boolean = False) As pc_importgroups
         Dim panel As pc_importgroups = OpenPanel(Of pc_importgroups)(main, main.btn_ImportGroups)
         Assert.Equal(Domain, panel.rootPath.Text)
         Browse(panel.OpenFileDialog1, panel.browse_btn, panel.importfile, file)
@@ -11,11 +11,17 @@ Public Class ImportGroupsTests
         panel.selectall.PerformClick()
         Application.DoEvents()
         Assert.Equal(panel.importresults.Rows.Count, panel.importresults.SelectedRows.Count)
-        panel.importMembers.Checked = False
+        panel.importMembers.Checked = members
         panel.secSearchString.Text = securityOu
         panel.nonsecSearchString.Text = distributionOu
+        ' The worker changes the status only through the panel's own thread.
+        Dim otherThreads As Integer = 0
+        AddHandler panel.ToolStripStatusLabel1.TextChanged, Sub() If panel.InvokeRequired Then otherThreads += 1
+        panel.btn_import.PerformClick()
+        ' A second click while the import runs is ignored.
         panel.btn_import.PerformClick()
         Assert.True(Ui.Pump(Function() Ended.Contains(panel.ToolStripStatusLabel1.Text)))
+        Assert.Equal(0, otherThreads)
         If panel.ToolStripStatusLabel1.Text = Ended(0) Then Ui.Expect("Groups imported")
         Return panel
     End Function
@@ -35,13 +41,28 @@ Public Class ImportGroupsTests
     End Sub
 
     <Fact>
-    Public Sub ARowWithoutAMandatoryValueIsSkippedAndAnEmptyOuBoxAborts()
-        Dim name As String = "g" & Run
-        Dim file As String = WriteTable("ADGroupResults", Columns, {name, "268435456", "", "4", "", ""})
+    Public Sub AMemberThatFailsLeavesTheNextGroupsMembersToRun()
+        Dim groups As String = WriteTable("ADGroupResults", Columns,
+            {"All Staff", "268435457", "8", "4", "", "CN=x" & Run & ";"},
+            {"Staff Security", "268435456", "-2147483646", "4", "", "CN=y" & Run & ";"})
         Using main As New MyAdPort()
-            Import(main, file)
+            Import(main, groups, members:=True)
+        End Using
+        Dim log As String = File.ReadAllText(Path.Combine(Here, "Logfiles", "error_log.txt"))
+        Assert.Contains("Member not found: x" & Run, log)
+        Assert.Contains("Member not found: y" & Run, log)
+    End Sub
+
+    <Fact>
+    Public Sub ARowWithoutAMandatoryValueIsSkippedAFailedGroupIsReportedAndAnEmptyOuBoxAborts()
+        Dim name As String = "g" & Run
+        Dim file As String = WriteTable("ADGroupResults", Columns, {name, "268435456", "", "4", "", ""}, {"h" & Run, "268435456", "-2147483646", "4", "", ""})
+        Using main As New MyAdPort()
+            Dim status As String = Import(main, file).ToolStripStatusLabel1.Text
             Assert.Contains("Mandatory 'grouptype' value is missing, skipping this group", Ui.Messages())
             Assert.Empty(Search("(cn=" & name & ")"))
+            ' The status tells whether the valid group was created (under Mono its commit fails).
+            Assert.Equal(If(Search("(cn=h" & Run & ")").Any(), Ended(0), Ended(2)), status)
 
             Assert.Equal(Ended(1), Import(main, file, securityOu:="").ToolStripStatusLabel1.Text)
             Assert.Contains("No destination OU provided for the security groups. Please check your destination ou for Security Groups", Ui.Messages())

@@ -6,8 +6,11 @@ Public Class ImportUsersTests
         Return {"Test " & name, name, givenName, name & "@example.com", name & "@example.com", "512", "top;user"}
     End Function
 
-    ''' <summary>Loads the file with Browse, selects every row and runs IMPORT USERS into the OU.</summary>
-    Private Shared Function Import(ByVal main As MyAdPort, ByVal file As String, ByVal ou As String) As pc_import
+    ''' <summary>
+    ''' Loads the file with Browse, selects every row and runs IMPORT USERS into the OU, with
+    ''' integrated authentication or else with the given user and password.
+    ''' </summary>
+    Private Shared Function Import(ByVal main As MyAdPort, ByVal file As String, ByVal ou As String, Optional ByVal user As String = Nothing, Optional ByVal password As String = Nothing) As pc_import
         Dim panel As pc_import = OpenPanel(Of pc_import)(main, main.btn_Import)
         Assert.Equal(Domain, panel.rootPath.Text)
         Browse(panel.OpenFileDialog1, panel.browse_btn, panel.importfile, file)
@@ -17,8 +20,20 @@ Public Class ImportUsersTests
         Assert.Equal(panel.importresults.Rows.Count, panel.importresults.SelectedRows.Count)
         panel.createMailboxes.Checked = False
         panel.searchString.Text = ou
+        If user IsNot Nothing Then
+            panel.CB_intauth.Checked = False
+            Assert.True(panel.tb_username.Enabled AndAlso panel.tb_password.Enabled)
+            panel.tb_username.Text = user
+            panel.tb_password.Text = password
+        End If
+        ' The worker changes the status only through the panel's own thread.
+        Dim otherThreads As Integer = 0
+        AddHandler panel.ToolStripStatusLabel1.TextChanged, Sub() If panel.InvokeRequired Then otherThreads += 1
+        panel.btn_import.PerformClick()
+        ' A second click while the import runs is ignored.
         panel.btn_import.PerformClick()
         Assert.True(Ui.Pump(Function() Ended.Contains(panel.ToolStripStatusLabel1.Text)))
+        Assert.Equal(0, otherThreads)
         If panel.ToolStripStatusLabel1.Text = Ended(0) Then Ui.Expect("Users imported")
         Return panel
     End Function
@@ -51,6 +66,17 @@ Public Class ImportUsersTests
         Dim saved = File.ReadAllLines(Path.Combine(passwords, "userpasswords.txt")).Select(Function(l) l.Split(","c))
         Assert.Equal(names.OrderBy(Function(n) n), saved.Select(Function(p) p(0)).OrderBy(Function(n) n))
         Assert.All(saved, Sub(p) Assert.InRange(p(1).Length, 9, 11))
+    End Sub
+
+    <Fact>
+    Public Sub TypedCredentialsCreateTheUsersAsThatAccount()
+        Dim name As String = "d" & Run
+        Using main As New MyAdPort()
+            Import(main, WriteTable("ADResults", Columns, UserRow(name)), "OU=SBSUsers", "cn=admin,dc=example,dc=com", "secret")
+        End Using
+        Using searcher As New DirectorySearcher(New DirectoryEntry(Domain), "(sAMAccountName=" & name & ")", {"creatorsName"})
+            Assert.Equal("cn=admin,dc=example,dc=com", searcher.FindOne().Properties("creatorsname")(0))
+        End Using
     End Sub
 
     <Fact>
