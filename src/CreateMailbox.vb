@@ -42,22 +42,34 @@ Public Class CreateMailbox
         consoleInfo = config.AddPSSnapIn("Microsoft.Exchange.Management.PowerShell.Admin", _
                   consoleError)
 
-        ' create space and open it
-        Dim rSpace As Runspace = RunspaceFactory.CreateRunspace(config)
-        rSpace.Open()
+        ' create space and open it; both are closed when the call ends, also when Invoke throws
+        Using rSpace As Runspace = RunspaceFactory.CreateRunspace(config)
+            rSpace.Open()
 
-        Dim pline As Pipeline = rSpace.CreatePipeline()
+            Using pline As Pipeline = rSpace.CreatePipeline()
 
-        ' construct command
-        Dim cmdString As String = "Enable-Mailbox"
-        commandline = New Command(cmdString)
-        commandline.Parameters.Add("Identity", wIdentity)
-        commandline.Parameters.Add("Alias", wAlias)
-        commandline.Parameters.Add("Database", wDatabase)
-        pline.Commands.Add(commandline)
+                ' construct command
+                Dim cmdString As String = "Enable-Mailbox"
+                commandline = New Command(cmdString)
+                commandline.Parameters.Add("Identity", wIdentity)
+                commandline.Parameters.Add("Alias", wAlias)
+                commandline.Parameters.Add("Database", wDatabase)
+                pline.Commands.Add(commandline)
 
-        results = Nothing
-        results = pline.Invoke()
+                results = Nothing
+                results = pline.Invoke()
+
+                ' A cmdlet that fails writes an error record instead of throwing: each is logged
+                ' and the box reports them.
+                Dim pipelineErrors As ICollection(Of Object) = pline.Error.ReadToEnd
+                For Each pipelineobject As Object In pipelineErrors
+                    mErrorHandler.appendError(Nothing, "Pipeline error : " & pipelineobject.ToString())
+                Next
+                If pipelineErrors.Count > 0 Then
+                    MessageBox.Show("One or more errors occured while mail enabling the user(s), please see errorlog for details")
+                End If
+            End Using
+        End Using
 
     End Sub
 
@@ -86,49 +98,51 @@ Public Class CreateMailbox
             consoleInfo = config.AddPSSnapIn("Microsoft.Exchange.Management.PowerShell.Admin", consoleError)
         End If
 
-        ' create space and open it
-        Dim rSpace As Runspace = RunspaceFactory.CreateRunspace(config)
-        rSpace.Open()
+        ' create space and open it; both are closed when the call ends, also when Invoke throws
+        Using rSpace As Runspace = RunspaceFactory.CreateRunspace(config)
+            rSpace.Open()
 
-        Dim pline As Pipeline = rSpace.CreatePipeline()
+            Using pline As Pipeline = rSpace.CreatePipeline()
 
-        ' construct command
-        Dim cmdScript As String = ""
-        Dim cmdString As String = "Enable-Mailbox"
-        For Each wMA As NewMailAccount In wMailAccounts
+                ' construct command
+                Dim cmdScript As String = ""
+                Dim cmdString As String = "Enable-Mailbox"
+                For Each wMA As NewMailAccount In wMailAccounts
 
 
-            ' An empty wDatabase, which is the default, leaves -Database off the command.
-            If wDatabase.Length > 0 Then
-                ' Each value goes inside single quotes after QuotePs, so an apostrophe in a name
-                ' cannot end the string early. For example, alias o'neil is written as 'o''neil'.
-                cmdScript = cmdScript + "Enable-Mailbox -Identity '" + QuotePs(wMA.MyIdentity) + "' -Alias '" + QuotePs(wMA.MyAlias) + "' -Database '" + QuotePs(wDatabase) + "'; "
-            Else
-                cmdScript = cmdScript + "Enable-Mailbox -Identity '" + QuotePs(wMA.MyIdentity) + "' -Alias '" + QuotePs(wMA.MyAlias) + "'; "
-            End If
+                    ' An empty wDatabase, which is the default, leaves -Database off the command.
+                    If wDatabase.Length > 0 Then
+                        ' Each value goes inside single quotes after QuotePs, so an apostrophe in a name
+                        ' cannot end the string early. For example, alias o'neil is written as 'o''neil'.
+                        cmdScript = cmdScript + "Enable-Mailbox -Identity '" + QuotePs(wMA.MyIdentity) + "' -Alias '" + QuotePs(wMA.MyAlias) + "' -Database '" + QuotePs(wDatabase) + "'; "
+                    Else
+                        cmdScript = cmdScript + "Enable-Mailbox -Identity '" + QuotePs(wMA.MyIdentity) + "' -Alias '" + QuotePs(wMA.MyAlias) + "'; "
+                    End If
 
-        Next
+                Next
 
-        '## Execute the command
-        pline.Commands.AddScript(cmdScript)
+                '## Execute the command
+                pline.Commands.AddScript(cmdScript)
 
-        results = Nothing
-        results = pline.Invoke()
+                results = Nothing
+                results = pline.Invoke()
 
-        Dim pipelineobject As Object
-        Dim pipelineerrorCount As Integer
-        ' Errors are read only after Invoke returns. Each one is logged, and one message box
-        ' covers all of them.
-        If Not pline.Error Is Nothing Then
-            pipelineerrorCount = 0
-            For Each pipelineobject In pline.Error.ReadToEnd
-                pipelineerrorCount += 1
-                mErrorHandler.appendError(Nothing, "Pipeline error : " & pipelineobject.ToString())
-            Next
-            If pipelineerrorCount > 0 Then
-                MessageBox.Show("One or more errors occured while mail enabling the user(s), please see errorlog for details")
-            End If
-        End If
+                Dim pipelineobject As Object
+                Dim pipelineerrorCount As Integer
+                ' Errors are read only after Invoke returns. Each one is logged, and one message box
+                ' covers all of them.
+                If Not pline.Error Is Nothing Then
+                    pipelineerrorCount = 0
+                    For Each pipelineobject In pline.Error.ReadToEnd
+                        pipelineerrorCount += 1
+                        mErrorHandler.appendError(Nothing, "Pipeline error : " & pipelineobject.ToString())
+                    Next
+                    If pipelineerrorCount > 0 Then
+                        MessageBox.Show("One or more errors occured while mail enabling the user(s), please see errorlog for details")
+                    End If
+                End If
+            End Using
+        End Using
     End Sub
 
 
@@ -154,39 +168,41 @@ Public Class CreateMailbox
             consoleInfo = config.AddPSSnapIn("Microsoft.Exchange.Management.PowerShell.Admin", consoleError)
         End If
 
-        ' create space and open it
-        Dim rSpace As Runspace = RunspaceFactory.CreateRunspace(config)
-        rSpace.Open()
+        ' create space and open it; both are closed when the call ends, also when Invoke throws
+        Using rSpace As Runspace = RunspaceFactory.CreateRunspace(config)
+            rSpace.Open()
 
-        Dim pline As Pipeline = rSpace.CreatePipeline()
+            Using pline As Pipeline = rSpace.CreatePipeline()
 
-        ' construct command
-        Dim cmdScript As String = ""
-        Dim cmdString As String = "Enable-Mailbox"
-        For Each wMA As NewMailAccount In wMailAccounts
+                ' construct command
+                Dim cmdScript As String = ""
+                Dim cmdString As String = "Enable-Mailbox"
+                For Each wMA As NewMailAccount In wMailAccounts
 
-            cmdScript = cmdScript + "Enable-DistributionGroup -Identity '" + QuotePs(wMA.MyIdentity) + "' -Alias '" + QuotePs(wMA.MyAlias) + "'; "
+                    cmdScript = cmdScript + "Enable-DistributionGroup -Identity '" + QuotePs(wMA.MyIdentity) + "' -Alias '" + QuotePs(wMA.MyAlias) + "'; "
 
-        Next
+                Next
 
-        '## Execute the command
-        pline.Commands.AddScript(cmdScript)
+                '## Execute the command
+                pline.Commands.AddScript(cmdScript)
 
-        results = Nothing
-        results = pline.Invoke()
+                results = Nothing
+                results = pline.Invoke()
 
-        Dim pipelineobject As Object
-        Dim pipelineerrorCount As Integer
-        If Not pline.Error Is Nothing Then
-            pipelineerrorCount = 0
-            For Each pipelineobject In pline.Error.ReadToEnd
-                pipelineerrorCount += 1
-                mErrorHandler.appendError(Nothing, "Pipeline error : " & pipelineobject.ToString())
-            Next
-            If pipelineerrorCount > 0 Then
-                MessageBox.Show("One or more errors occured while mail enabling the group(s), please see errorlog for details")
-            End If
-        End If
+                Dim pipelineobject As Object
+                Dim pipelineerrorCount As Integer
+                If Not pline.Error Is Nothing Then
+                    pipelineerrorCount = 0
+                    For Each pipelineobject In pline.Error.ReadToEnd
+                        pipelineerrorCount += 1
+                        mErrorHandler.appendError(Nothing, "Pipeline error : " & pipelineobject.ToString())
+                    Next
+                    If pipelineerrorCount > 0 Then
+                        MessageBox.Show("One or more errors occured while mail enabling the group(s), please see errorlog for details")
+                    End If
+                End If
+            End Using
+        End Using
     End Sub
 
 End Class

@@ -156,7 +156,7 @@ Public Class errorHandler
     Private Sub checkErrorFileExistance(ByVal fileName As String)
         If IO.File.Exists(fileName) = False Then
             Try
-                IO.File.Create(fileName)
+                IO.File.Create(fileName).Close()
             Catch ex As Exception
                 'do nothing
             End Try

@@ -152,7 +152,7 @@ Public Class pswClass
     ' @return random password of specified length
     Public Shared Function Generate(ByVal minLength As Integer, ByVal maxLength As Integer) As String
         If minLength <= 0 Or maxLength <= 0 Or minLength > maxLength Then
-            Generate = Nothing
+            Return Nothing
         End If
 
         ' create list of available character sets

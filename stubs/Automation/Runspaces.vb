@@ -29,6 +29,7 @@ Namespace System.Management.Automation.Runspaces
     End Class
 
     Public Class Runspace
+        Implements IDisposable
         Friend ReadOnly Configuration As RunspaceConfiguration
         Friend Opened As Boolean
 
@@ -43,6 +44,11 @@ Namespace System.Management.Automation.Runspaces
         Public Function CreatePipeline() As Pipeline
             Return New Pipeline(Me)
         End Function
+
+        ''' <summary>Closes the runspace: its pipelines no longer run.</summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Opened = False
+        End Sub
     End Class
 
     Public Class Command
@@ -88,6 +94,7 @@ Namespace System.Management.Automation.Runspaces
     End Class
 
     Public Class Pipeline
+        Implements IDisposable
         Private ReadOnly m_Runspace As Runspace
         Public ReadOnly Property Commands As New CommandCollection
         Public ReadOnly Property [Error] As New PipelineReader(Of Object)
@@ -116,6 +123,10 @@ Namespace System.Management.Automation.Runspaces
             Next
             Return output
         End Function
+
+        ''' <summary>Holds nothing that needs releasing here.</summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
 
         Private Sub RunCmdlet(ByVal name As String, ByVal parameters As List(Of KeyValuePair(Of String, Object)), ByVal output As Collection(Of PSObject))
             Dim exchangeLoaded As Boolean = m_Runspace.Configuration.SnapIns.Exists(Function(s) s.StartsWith("Microsoft.Exchange.Management.PowerShell.", StringComparison.OrdinalIgnoreCase))

@@ -40,5 +40,9 @@ Public Class MailboxTests
         Assert.Empty(Journaled(Sub() CreateMailbox.EnableMultipleExchangeAccounts(accounts)))
         Ui.Expect("One or more errors occured while mail enabling the user(s)")
         Assert.Contains("Pipeline error : Enable-Mailbox", File.ReadAllText(Path.Combine(Here, "Logfiles", "error_log.txt")))
+        ' The single-account call reports its failure too.
+        Ui.Forget()
+        Assert.Empty(Journaled(Sub() CreateMailbox.EnableExchangeAccount("", "nobody", Database)))
+        Ui.Expect("One or more errors occured while mail enabling the user(s)")
     End Sub
 End Class
