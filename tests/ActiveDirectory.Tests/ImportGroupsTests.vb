@@ -48,7 +48,8 @@ Public Class ImportGroupsTests
         Using main As New MyAdPort()
             Import(main, groups, members:=True)
         End Using
-        Dim log As String = File.ReadAllText(Path.Combine(Here, "Logfiles", "error_log.txt"))
+        ' The log may have been moved aside past 10 KB between the two entries.
+        Dim log As String = String.Concat(Directory.GetFiles(Path.Combine(Here, "Logfiles"), "*.txt", SearchOption.AllDirectories).Select(AddressOf File.ReadAllText))
         Assert.Contains("Member not found: x" & Run, log)
         Assert.Contains("Member not found: y" & Run, log)
     End Sub
