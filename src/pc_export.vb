@@ -40,8 +40,7 @@ Public Class pc_export
             wFilePath = SaveFileDialog1.FileName
 
             ''--- Remove Any data table columns that are NOT selected
-            Dim tmpTable As New DataTable()
-            tmpTable = myTable.Copy
+            Dim tmpTable As DataTable = myTable.Copy
             ' The loop walks the original table's columns and removes from the copy, so the
             ' collection being enumerated is never changed.
             For Each wColumn As DataColumn In myTable.Columns
@@ -80,25 +79,21 @@ Public Class pc_export
 
             ''-------------------- Export the Group the Data table ------------------------------------------
             If cb_export_secgroups.Checked = True OrElse cb_export_nonsecgroups.Checked = True Then
-                Dim tmpWfilePath As String = wFilePath
                 ' This drops the last four characters, expected to be ".xml", e.g. "users.xml"
                 ' becomes "users_groups.xml".
-                tmpWfilePath = tmpWfilePath.Remove(wFilePath.Length - 4)
-                tmpWfilePath = tmpWfilePath & "_groups.xml"
+                Dim groupsFilePath As String = wFilePath.Remove(wFilePath.Length - 4) & "_groups.xml"
 
                 Dim lstRemovals As New List(Of DataRow)
 
                 If cb_export_secgroups.Checked = True AndAlso cb_export_nonsecgroups.Checked = True Then
                     ' With both boxes checked, the whole group table is written unfiltered.
-                    myGroupTable.WriteXml(tmpWfilePath, XmlWriteMode.WriteSchema, False)
+                    myGroupTable.WriteXml(groupsFilePath, XmlWriteMode.WriteSchema, False)
                 ElseIf cb_export_secgroups.Checked = True AndAlso cb_export_nonsecgroups.Checked = False Then
-                    Dim tmpTable2 As New DataTable()
-                    tmpTable2 = myGroupTable.Copy
+                    Dim tmpTable2 As DataTable = myGroupTable.Copy
                     For Each drow As DataRow In tmpTable2.Rows
-                        ' The double negation puts rows with this samaccounttype into the removal
-                        ' list. These are the groups listed as non-security, so only the rest is
-                        ' written.
-                        If Not (Not drow("samaccounttype").ToString = "268435457") Then
+                        ' Rows with this samaccounttype go into the removal list. These are the
+                        ' groups listed as non-security, so only the rest is written.
+                        If drow("samaccounttype").ToString = "268435457" Then
                             lstRemovals.Add(drow) ''... add to the removal list
                         End If
                     Next
@@ -106,10 +101,9 @@ Public Class pc_export
                     For Each rRow As DataRow In lstRemovals
                         tmpTable2.Rows.Remove(rRow)  ''--remove from the data table
                     Next
-                    tmpTable2.WriteXml(tmpWfilePath, XmlWriteMode.WriteSchema, False)
+                    tmpTable2.WriteXml(groupsFilePath, XmlWriteMode.WriteSchema, False)
                 ElseIf cb_export_secgroups.Checked = False AndAlso cb_export_nonsecgroups.Checked = True Then
-                    Dim tmpTable3 As New DataTable()
-                    tmpTable3 = myGroupTable.Copy
+                    Dim tmpTable3 As DataTable = myGroupTable.Copy
                     For Each drow As DataRow In tmpTable3.Rows
                         ' This keeps only the rows with samaccounttype 268435457, the ones shown
                         ' in the non-security list.
@@ -121,7 +115,7 @@ Public Class pc_export
                     For Each rRow As DataRow In lstRemovals
                         tmpTable3.Rows.Remove(rRow)  ''--remove from the data table
                     Next
-                    tmpTable3.WriteXml(tmpWfilePath, XmlWriteMode.WriteSchema, False)
+                    tmpTable3.WriteXml(groupsFilePath, XmlWriteMode.WriteSchema, False)
                 End If
 
 
@@ -155,8 +149,8 @@ Public Class pc_export
                 t.Start()
 
                 '' search for groups and store the result for later use
-                Dim SearchMembers As New Thread(AddressOf .searchGroups)
-                SearchMembers.Start()
+                Dim groupSearch As New Thread(AddressOf .searchGroups)
+                groupSearch.Start()
 
             End With
         Catch ex As Exception
@@ -212,14 +206,14 @@ Public Class pc_export
             End Try
 
             ''--- add to data table
-            Dim volt As String = String.Empty
+            Dim joinedValues As String = String.Empty
             ' Multi-valued properties are joined into one cell, e.g. values "a" and "b" become
             ' "a;b".
-            For Each x As Object In CType(result.Properties(wProp), System.DirectoryServices.ResultPropertyValueCollection)
-                volt = volt & x.ToString & ";"
+            For Each x As Object In result.Properties(wProp)
+                joinedValues = joinedValues & x.ToString & ";"
             Next
-            volt = volt.TrimEnd(";")
-            drow(wProp) = volt
+            joinedValues = joinedValues.TrimEnd(";")
+            drow(wProp) = joinedValues
         Next
         myTable.Rows.Add(drow)
 
@@ -245,16 +239,16 @@ Public Class pc_export
         ' changed through Invoke.
         Me.Invoke(New MethodInvoker(Sub()
                                         If cols.Items.IndexOf("givenname") > -1 Then
-                                            cols.SetSelected(cols.Items.IndexOf("givenname".ToLower), True)
+                                            cols.SetSelected(cols.Items.IndexOf("givenname"), True)
                                         End If
                                         If cols.Items.IndexOf("cn") > -1 Then
-                                            cols.SetSelected(cols.Items.IndexOf("cn".ToLower), True)
+                                            cols.SetSelected(cols.Items.IndexOf("cn"), True)
                                         End If
                                         If cols.Items.IndexOf("samaccountname") > -1 Then
-                                            cols.SetSelected(cols.Items.IndexOf("samaccountname".ToLower), True)
+                                            cols.SetSelected(cols.Items.IndexOf("samaccountname"), True)
                                         End If
                                         If cols.Items.IndexOf("userprincipalname") > -1 Then
-                                            cols.SetSelected(cols.Items.IndexOf("userprincipalname".ToLower), True)
+                                            cols.SetSelected(cols.Items.IndexOf("userprincipalname"), True)
                                         End If
                                     End Sub))
 
@@ -304,9 +298,9 @@ Public Class pc_export
         drow = myGroupTable.NewRow
         ' Only these attributes are stored for groups. The property name is lowercased before the
         ' lookup.
-        Dim colToString() As String = {"samaccounttype", "grouptype", "samaccountname", "mail", "description", "instancetype", "member"}
+        Dim groupColumns() As String = {"samaccounttype", "grouptype", "samaccountname", "mail", "description", "instancetype", "member"}
         For Each wProp As String In result.Properties.PropertyNames
-            If Array.IndexOf(colToString, wProp.ToLower) > -1 Then
+            If Array.IndexOf(groupColumns, wProp.ToLower) > -1 Then
                 Try
                     If Not myGroupTable.Columns.Contains(wProp) Then
                         myGroupTable.Columns.Add(wProp, GetType(String))
@@ -317,12 +311,12 @@ Public Class pc_export
                 End Try
 
                 ''--- add to data table
-                Dim volt As String = String.Empty
-                For Each x As Object In CType(result.Properties(wProp), System.DirectoryServices.ResultPropertyValueCollection)
-                    volt = volt & x.ToString & ";"
+                Dim joinedValues As String = String.Empty
+                For Each x As Object In result.Properties(wProp)
+                    joinedValues = joinedValues & x.ToString & ";"
                 Next
-                volt = volt.TrimEnd(";")
-                drow(wProp) = volt
+                joinedValues = joinedValues.TrimEnd(";")
+                drow(wProp) = joinedValues
             End If
 
         Next
