@@ -155,7 +155,7 @@ Public Class pc_import
         Try
             Dim oPassword As Object() = New Object(0) {}
             oPassword(0) = sPassword
-            Dim ret As Object = dEntry.Invoke("SetPassword", oPassword)
+            dEntry.Invoke("SetPassword", oPassword)
             dEntry.CommitChanges()
 
         Catch ex As Exception
@@ -182,8 +182,6 @@ Public Class pc_import
     End Sub
     Public Sub CreateAdAccounts()
         'Start creating accounts
-        Dim optionEnabled As Boolean = True
-
         Dim rootPathString As String = Me.rootPath.Text
         Dim orgSearchString As String = Me.searchString.Text
 
@@ -296,7 +294,7 @@ Public Class pc_import
                 currentUserId = row.Cells("samaccountname").Value.ToString
                 ' The entry exists only locally until CommitChanges. Nothing is written to the
                 ' directory before then.
-                Dim deadto As System.DirectoryServices.DirectoryEntry = coll.Add("CN=" & currentCnValue, "user")
+                Dim newUser As System.DirectoryServices.DirectoryEntry = coll.Add("CN=" & currentCnValue, "user")
                 RaiseEvent StatusStringChanged("Importing user " & currentUserCounter & " of " & rowCount & " : " & currentCnValue)
 
 
@@ -308,7 +306,7 @@ Public Class pc_import
                         ' Every column except cn is written under its own column name, so the XML
                         ' column names must be directory attribute names. An empty cell comes
                         ' through as DBNull, whose ToString is "", so SetADProperty skips it.
-                        SetADProperty(deadto, importresults.Columns(cc).Name, row.Cells(cc).Value.ToString)
+                        SetADProperty(newUser, importresults.Columns(cc).Name, row.Cells(cc).Value.ToString)
                     End If
 
                 Next
@@ -317,7 +315,7 @@ Public Class pc_import
                     ' the Catch writes the mandatory attributes first and then each optional
                     ' attribute with its own commit, so a rejected optional attribute is logged
                     ' without losing the others.
-                    deadto.CommitChanges()
+                    newUser.CommitChanges()
                 Catch ex As Exception
                     'user is added and can be edited
                     Dim directoryAddUser As DirectoryEntry = coll.Add("CN=" & currentCnValue, "user")
@@ -350,7 +348,7 @@ Public Class pc_import
                         End If
                     Next
                     'commit non mandatory
-                    deadto = directoryAddUser
+                    newUser = directoryAddUser
                     directoryAddUser.Close()
                 End Try
                 'The account is created, enable it
@@ -358,29 +356,28 @@ Public Class pc_import
 
                 ' With psw_one off, each user gets a generated password between psw_minlength and
                 ' psw_maxlength. With psw_one on, every user gets the same psw_password. Generated
-                ' passwords are appended to the password file only when psw_savepasswords is True;
-                ' optionEnabled is always True.
+                ' passwords are appended to the password file only when psw_savepasswords is True.
                 If My.Settings.psw_one = False Then
                     userPassword = pswClass.Generate(Convert.ToInt32(My.Settings.psw_minlength), Convert.ToInt32(My.Settings.psw_maxlength))
                     Select Case My.Settings.psw_savepasswords
                         Case False
-                            SetPassword(deadto, userPassword)
+                            SetPassword(newUser, userPassword)
 
-                        Case optionEnabled
+                        Case True
                             Dim psw As New pswClass(currentUserId, userPassword)
-                            SetPassword(deadto, userPassword)
+                            SetPassword(newUser, userPassword)
                             psw.appendUserPassword(currentUserId, userPassword)
                             psw = Nothing
 
                     End Select
 
                 Else
-                    SetPassword(deadto, My.Settings.psw_password)
+                    SetPassword(newUser, My.Settings.psw_password)
                 End If
                 ' Runs after SetPassword, so the account already has its password when the
                 ' disabled bit is cleared.
-                EnableAccount(deadto)
-                deadto.Close()
+                EnableAccount(newUser)
+                newUser.Close()
                 ' The cn is passed for both arguments.
                 Dim tempNewMailAccount As New NewMailAccount(currentCnValue, currentCnValue)
                 Me.myListOfNewMailaccounts.Add(tempNewMailAccount)
@@ -538,10 +535,10 @@ Public Class pc_import
 
             ouSearch.SearchScope = SearchScope.Subtree
 
-            Dim ouResultPath As DirectoryEntry = ouSearch.FindOne.GetDirectoryEntry
+            Dim ouResult As DirectoryEntry = ouSearch.FindOne.GetDirectoryEntry
             ouEntry.Close()
-            If Not IsNothing(ouResultPath) Then
-                Return ouResultPath
+            If Not IsNothing(ouResult) Then
+                Return ouResult
             End If
         Catch ex As Exception
             Return Nothing
@@ -550,7 +547,6 @@ Public Class pc_import
     End Function
 
     Public Function GetDefaultLDAPPath() As String
-        Dim serverLdap As String = String.Empty
         Try
             Dim rootDSE As DirectoryEntry = New DirectoryEntry("LDAP://RootDSE")
             Dim LDAPNamingContext As String = CStr(rootDSE.Properties("DefaultNamingContext").Value)
@@ -562,7 +558,6 @@ Public Class pc_import
 
     End Function
     Public Function GetDefaultLDAPConfigPath() As String
-        Dim serverLdap As String = String.Empty
         Try
             Dim rootDSE As DirectoryEntry = New DirectoryEntry("LDAP://RootDSE")
             Dim LDAPNamingContext As String = CStr(rootDSE.Properties("ConfigurationNamingContext").Value)
