@@ -345,18 +345,17 @@ Public Class pc_importgroups
                 CN = row.Cells("samaccountname").Value.ToString
                 RaiseEvent StatusStringChanged("Importing group " & currentimport & " of " & ImportCounter & " : " & CN)
                 'Manipulate AD group attributes...
-                Dim HasGroup As Boolean = False
                 ' Matches cn or samAccountName of any object anywhere under the root. A match
                 ' means the group is neither created nor updated, but it still takes part in mail
                 ' queuing and member import.
-                HasGroup = CheckGroupExistance(ouString, CN)
+                Dim HasGroup As Boolean = CheckGroupExistance(ouString, CN)
                 If HasGroup = False Then
-                    Dim isSecGroup As String = row.Cells("samaccounttype").Value.ToString
+                    Dim accountType As String = row.Cells("samaccounttype").Value.ToString
                     Dim newGroup As DirectoryEntry
                     ' The account type is compared as text: only the exact string "268435457"
                     ' sends the group to the distribution OU, and every other value, including
                     ' numbers that differ only in formatting, goes to the security OU.
-                    If isSecGroup = "268435457" Then
+                    If accountType = "268435457" Then
                         newGroup = dirNonSecEntry.Children.Add("CN=" & CN, "group")
                     Else
                         newGroup = dirSecEntry.Children.Add("CN=" & CN, "group")
@@ -400,13 +399,12 @@ Public Class pc_importgroups
                 row.Cells("mail").Value.ToString IsNot Nothing AndAlso _
                 row.Cells("mail").Value.ToString.Length > 0 AndAlso _
                 CInt(row.Cells("grouptype").Value) = 8 Then
-                    Dim temporaryEmailAddress As String = String.Empty
-                    temporaryEmailAddress = row.Cells("mail").Value.ToString
-                    Dim intEmail As Integer = temporaryEmailAddress.IndexOf("@")
-                    If Not intEmail = -1 Then
-                        temporaryEmailAddress = temporaryEmailAddress.Remove(intEmail)
+                    Dim mailAlias As String = row.Cells("mail").Value.ToString
+                    Dim atIndex As Integer = mailAlias.IndexOf("@")
+                    If Not atIndex = -1 Then
+                        mailAlias = mailAlias.Remove(atIndex)
                     End If
-                    Dim myNewMailAccount As New NewMailAccount(CN, temporaryEmailAddress)
+                    Dim myNewMailAccount As New NewMailAccount(CN, mailAlias)
                     myListOfNewMailaccounts.Add(myNewMailAccount)
                 End If
 
@@ -432,34 +430,32 @@ Public Class pc_importgroups
                 ' reported and skipped.
                 If Not row.Cells("member").Value.ToString.Length > 0 Then
                     ' No members found, skipping this group
-                    Dim groupname As String = String.Empty
-                    groupname = row.Cells("samaccountname").Value.ToString
+                    Dim groupname As String = row.Cells("samaccountname").Value.ToString
                     RaiseEvent StatusStringChanged("No members in group " & groupname)
                     Continue For
                 End If
 
 
                 ' Search for the group with the domaincontroller
-                Dim sGroupPath As String = String.Empty
-                sGroupPath = row.Cells("samaccountname").Value.ToString()
+                Dim groupAccountName As String = row.Cells("samaccountname").Value.ToString()
 
-                RaiseEvent StatusStringChanged("Importing group members from " & sGroupPath & " ( " & currentimport & " of " & ImportCounter & " )")
-                Dim objRootDSE = New DirectorySearcher(NewEntry(ouString))
-                objRootDSE.PageSize = 5
-                objRootDSE.ServerTimeLimit = New TimeSpan(0, 10, 0)
+                RaiseEvent StatusStringChanged("Importing group members from " & groupAccountName & " ( " & currentimport & " of " & ImportCounter & " )")
+                Dim groupSearcher = New DirectorySearcher(NewEntry(ouString))
+                groupSearcher.PageSize = 5
+                groupSearcher.ServerTimeLimit = New TimeSpan(0, 10, 0)
                 ' Groups are created with CN equal to their sAMAccountName, so the second pass
                 ' finds each group by that CN.
-                objRootDSE.Filter = "(&(objectClass=group)(CN=" & EscapeLdapFilterValue(sGroupPath) & "))"
+                groupSearcher.Filter = "(&(objectClass=group)(CN=" & EscapeLdapFilterValue(groupAccountName) & "))"
                 Dim seResults As SearchResultCollection
 
                 Dim activeGroupDomainEntry As DirectoryEntry = Nothing
 
                 Try
-                    seResults = objRootDSE.FindAll()
+                    seResults = groupSearcher.FindAll()
                 Catch e As Exception
-                    mErrorHandler.appendError(e, "Unable to connect to domaincontroller: " & ouString & " , filter = CN=" & sGroupPath)
+                    mErrorHandler.appendError(e, "Unable to connect to domaincontroller: " & ouString & " , filter = CN=" & groupAccountName)
                     MessageBox.Show("Unable to connect to domaincontroller : " & vbNewLine & e.Message)
-                    objRootDSE.Dispose()
+                    groupSearcher.Dispose()
                     If activeGroupDomainEntry IsNot Nothing Then
                         activeGroupDomainEntry.Close()
                     End If
@@ -517,17 +513,17 @@ Public Class pc_importgroups
                             If userFound = False Then
                                 Dim DistinguishedName As String = findUserDN(userName)
                                 If DistinguishedName.Length > 0 Then
-                                    RaiseEvent StatusStringChanged("Adding " & userName & " to " & sGroupPath)
+                                    RaiseEvent StatusStringChanged("Adding " & userName & " to " & groupAccountName)
                                     Try
                                         activeGroupDomainEntry.Invoke("Add", New Object() {DistinguishedName})
                                     Catch e As Exception
                                         mErrorHandler.appendError(e, "Unable to add the member: " & userName)
-                                        objRootDSE.Dispose()
+                                        groupSearcher.Dispose()
                                         activeGroupDomainEntry.Close()
                                     End Try
                                 Else
                                     mErrorHandler.appendError(Nothing, "Member not found: " & userName)
-                                    objRootDSE.Dispose()
+                                    groupSearcher.Dispose()
                                     activeGroupDomainEntry.Close()
                                 End If
                             End If
@@ -541,7 +537,7 @@ Public Class pc_importgroups
                 End If
                 'Gracefully close the searchresult
                 seResults.Dispose()
-                objRootDSE.Dispose()
+                groupSearcher.Dispose()
             Next
         End If
 
@@ -671,9 +667,9 @@ Public Class pc_importgroups
             Dim search As New DirectorySearcher(parentOU)
             search.Filter = String.Format("(cn={0})", EscapeLdapFilterValue(userCN))
             search.SearchScope = DirectoryServices.SearchScope.Subtree
-            Dim userName As DirectoryServices.DirectoryEntry = search.FindOne.GetDirectoryEntry
+            Dim userEntry As DirectoryServices.DirectoryEntry = search.FindOne.GetDirectoryEntry
             parentOU.Close()
-            Return userName
+            Return userEntry
         Catch ex As Exception
             Return Nothing
         End Try
@@ -724,11 +720,11 @@ Public Class pc_importgroups
             ' Matches either attribute, e.g. "(|(cn=Sales)(samAccountName=Sales))".
             search.Filter = String.Format("(|(cn={0})(samAccountName={0}))", EscapeLdapFilterValue(ObjectName))
             search.SearchScope = DirectoryServices.SearchScope.Subtree
-            Dim userPath As DirectoryServices.SearchResult = search.FindOne
+            Dim groupResult As DirectoryServices.SearchResult = search.FindOne
 
             parentOU.Close()
 
-            If Not IsNothing(userPath) Then
+            If Not IsNothing(groupResult) Then
                 Return True
             End If
         Catch ex As Exception
