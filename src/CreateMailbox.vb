@@ -49,14 +49,12 @@ Public Class CreateMailbox
             Using pline As Pipeline = rSpace.CreatePipeline()
 
                 ' construct command
-                Dim cmdString As String = "Enable-Mailbox"
-                commandline = New Command(cmdString)
+                commandline = New Command("Enable-Mailbox")
                 commandline.Parameters.Add("Identity", wIdentity)
                 commandline.Parameters.Add("Alias", wAlias)
                 commandline.Parameters.Add("Database", wDatabase)
                 pline.Commands.Add(commandline)
 
-                results = Nothing
                 results = pline.Invoke()
 
                 ' A cmdlet that fails writes an error record instead of throwing: each is logged
@@ -106,7 +104,6 @@ Public Class CreateMailbox
 
                 ' construct command
                 Dim cmdScript As String = ""
-                Dim cmdString As String = "Enable-Mailbox"
                 For Each wMA As NewMailAccount In wMailAccounts
 
 
@@ -124,7 +121,6 @@ Public Class CreateMailbox
                 '## Execute the command
                 pline.Commands.AddScript(cmdScript)
 
-                results = Nothing
                 results = pline.Invoke()
 
                 Dim pipelineobject As Object
@@ -176,7 +172,6 @@ Public Class CreateMailbox
 
                 ' construct command
                 Dim cmdScript As String = ""
-                Dim cmdString As String = "Enable-Mailbox"
                 For Each wMA As NewMailAccount In wMailAccounts
 
                     cmdScript = cmdScript + "Enable-DistributionGroup -Identity '" + QuotePs(wMA.MyIdentity) + "' -Alias '" + QuotePs(wMA.MyAlias) + "'; "
@@ -186,7 +181,6 @@ Public Class CreateMailbox
                 '## Execute the command
                 pline.Commands.AddScript(cmdScript)
 
-                results = Nothing
                 results = pline.Invoke()
 
                 Dim pipelineobject As Object
