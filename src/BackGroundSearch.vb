@@ -116,9 +116,7 @@ Public Class BackGroundSearch
             End Try
             Dim result As SearchResult
             Dim returnCount As Integer = 0
-            Dim total As Integer = 0
-            total = results.Count
-            RaiseEvent TotalResultsFound(total)
+            RaiseEvent TotalResultsFound(results.Count)
             For Each result In results
                 RaiseEvent ResultFound(result)
                 returnCount += 1

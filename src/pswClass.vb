@@ -264,7 +264,7 @@ Public Class pswClass
         Next
 
         ' Convert password characters into a string and return result.
-        Return New [String](password)
+        Return New String(password)
     End Function
 
     ' returns a cryptographically random number from minValue up to (not including) maxValue
