@@ -227,12 +227,8 @@ Public Class pc_import
         Dim coll As DirectoryEntries
 
         Try
-            dsObj = New DirectoryEntry(rootPathString)
             ' Explicit credentials are used only when integrated authentication is unchecked.
-            If CB_intauth.Checked = False Then
-                dsObj.Username = tb_username.Text
-                dsObj.Password = tb_password.Text
-            End If
+            dsObj = NewEntry(rootPathString)
             dsOU = Search_OU_entry(rootPathString, orgSearchString)
             ' If Search_OU_entry returned Nothing, reading Children throws here, and the import
             ' aborts through the Catch below.

@@ -300,14 +300,9 @@ Public Class pc_importgroups
         Dim dirNonSecEntry As DirectoryEntry
 
         Try
-            highestLevel = New DirectoryEntry(ouString)
-
-            ' The helper searches bind through NewEntry with the same credentials, so the OU
-            ' entries that the groups are added to carry them too.
-            If CB_intauth.Checked = False Then
-                highestLevel.Username = tb_username.Text
-                highestLevel.Password = tb_password.Text
-            End If
+            ' The root and the helper searches all bind through NewEntry, so the OU entries that
+            ' the groups are added to carry the same credentials.
+            highestLevel = NewEntry(ouString)
             ' Both entries assume checkGroups ran first and found or created the OUs. Each is the
             ' first OU with that name anywhere in the subtree, or Nothing when none is found.
             dirSecEntry = Search_OU_entry(ouString, secOUexists)
@@ -466,12 +461,8 @@ Public Class pc_importgroups
                 ' When no group with this CN is found under the root, its members are skipped
                 ' without a log entry.
                 If seResults.Count > 0 Then
-                    activeGroupDomainEntry = New DirectoryEntry(seResults(0).Path)
                     ' Add the members
-                    If CB_intauth.Checked = False Then
-                        activeGroupDomainEntry.Username = tb_username.Text
-                        activeGroupDomainEntry.Password = tb_password.Text
-                    End If
+                    activeGroupDomainEntry = NewEntry(seResults(0).Path)
 
                     'Refresh import member Array...
                     sGroupMembers = row.Cells("member").Value.ToString.Split(";")
